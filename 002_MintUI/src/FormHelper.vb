@@ -91,6 +91,53 @@ Friend NotInheritable Class FormHelper
         _LayoutCallback = layoutCallback
     End Sub
     ''' <summary>
+    ''' Lays the caption out from the form's size and client area, in window coordinates, then
+    ''' hands it to the layout callback and keeps what the callback leaves. A window 800 wide with
+    ''' a 784 wide client has FrameSize 8; a part that is not drawn gets an empty rectangle.
+    ''' </summary>
+    Public Sub Update()
+        Dim clientSize As Size = _Form.ClientSize
+        _FrameSize = (_Form.Width - clientSize.Width) \ 2
+        Dim clientTop As Integer = _Form.Height - _FrameSize - clientSize.Height
+        _ClientBounds = New Rectangle(_FrameSize, clientTop, clientSize.Width, clientSize.Height)
+        _CaptionBounds = New Rectangle(_FrameSize, _FrameSize, clientSize.Width, clientTop - _FrameSize)
+
+        ' The buttons are as tall as the caption and stand right to left: close, maximize,
+        ' minimize.
+        Dim buttonSize As New Size(SystemInformation.CaptionButtonSize.Width, _CaptionBounds.Height)
+        Dim textRight As Integer = _CaptionBounds.Right
+        _CloseButtonBounds = Rectangle.Empty
+        _MaximizeButtonBounds = Rectangle.Empty
+        _MinimizeButtonBounds = Rectangle.Empty
+        If RenderClose Then
+            _CloseButtonBounds = New Rectangle(New Point(textRight - buttonSize.Width, _CaptionBounds.Y), buttonSize)
+            textRight = _CloseButtonBounds.X
+        End If
+        If RenderMinMax Then
+            _MaximizeButtonBounds = New Rectangle(New Point(textRight - buttonSize.Width, _CaptionBounds.Y), buttonSize)
+            _MinimizeButtonBounds = New Rectangle(New Point(_MaximizeButtonBounds.X - buttonSize.Width, _CaptionBounds.Y), buttonSize)
+            textRight = _MinimizeButtonBounds.X
+        End If
+
+        ' The icon is centered on the caption's height at its left end; the text fills the rest.
+        Dim iconSize As Size = SystemInformation.SmallIconSize
+        _IconBounds = Rectangle.Empty
+        If RenderIcon Then
+            _IconBounds = New Rectangle(New Point(_CaptionBounds.X, _CaptionBounds.Y + (_CaptionBounds.Height - iconSize.Height) \ 2), iconSize)
+        End If
+        Dim textLeft As Integer = Math.Max(_IconBounds.Right, _CaptionBounds.X)
+        _TextBounds = New Rectangle(textLeft, _CaptionBounds.Y, Math.Max(textRight - textLeft, 0), _CaptionBounds.Height)
+
+        Dim e As New FormLayoutCaptionEventArgs(_CaptionBounds, _CloseButtonBounds, _MaximizeButtonBounds, _MinimizeButtonBounds, _IconBounds, _TextBounds)
+        _LayoutCallback(e)
+        _CloseButtonBounds = e.CloseButtonBounds
+        _MaximizeButtonBounds = e.MaximizeButtonBounds
+        _MinimizeButtonBounds = e.MinimizeButtonBounds
+        _IconBounds = e.IconBounds
+        _TextBounds = e.TextBounds
+    End Sub
+
+    ''' <summary>
     ''' The icon is drawn only when ControlBox and ShowIcon are both on and the border is not a
     ''' tool-window style.
     ''' </summary>

@@ -288,8 +288,10 @@ Public MustInherit Class MintForm
         End If
 
         Dim hdc As IntPtr = Win32.GetWindowDC(Handle)
+        ' The buffer renders through a Graphics of the window DC: Mono lacks Allocate for a bare DC.
+        Dim windowGraphics As Graphics = System.Drawing.Graphics.FromHdc(hdc)
         Dim bufferedGraphicsContext As BufferedGraphicsContext = BufferedGraphicsManager.Current
-        Dim bufferedGraphics As BufferedGraphics = bufferedGraphicsContext.Allocate(hdc, captionBounds)
+        Dim bufferedGraphics As BufferedGraphics = bufferedGraphicsContext.Allocate(windowGraphics, captionBounds)
 
         Dim graphics As Graphics = bufferedGraphics.Graphics
         Dim closeButtonState As MouseState = GetCloseButtonState()
@@ -309,6 +311,7 @@ Public MustInherit Class MintForm
 
         bufferedGraphics.Render()
         bufferedGraphics.Dispose()
+        windowGraphics.Dispose()
     End Sub
 
     Private Sub DrawFrame()

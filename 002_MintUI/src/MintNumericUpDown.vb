@@ -18,7 +18,16 @@ Public MustInherit Class MintNumericUpDown
 
     'public
 
-    Public MustOverride Sub OnPaint(ByVal e As NumericUpDownPaintEventArgs)
+    Public MustOverride Overloads Sub OnPaint(ByVal e As NumericUpDownPaintEventArgs)
+
+    ''' <summary>
+    ''' The padding starts at 2, the band the hook paints, and the spin buttons are hidden with
+    ''' their mouse press bound, so presses on the painted buttons reach them.
+    ''' </summary>
+    Public Sub New()
+        _Padding = New Padding(2)
+        PrepareUpDownButton()
+    End Sub
 
     ''' <summary>
     ''' Shadows the base property; the value is only stored here and never reaches the native
@@ -197,7 +206,8 @@ Public MustInherit Class MintNumericUpDown
             ' twice.
             If Not _RaisedMouseDown Then
                 _RaisedMouseDown = True
-                _OnUpDownMouseDown(e)
+                ' The press is handed on in the spin buttons' own coordinates.
+                _OnUpDownMouseDown(New MouseEventArgs(e.Button, e.Clicks, e.X - Controls.Item(0).Left, e.Y - Controls.Item(0).Top, e.Delta))
             End If
             _RaisedMouseDown = False
             UpdateMouseDown(True)

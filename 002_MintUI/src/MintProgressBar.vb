@@ -12,7 +12,7 @@ Public MustInherit Class MintProgressBar
     Private _MarqueeAnimationSpeed As Integer
 
     'public
-    Public MustOverride Sub OnPaint(ByVal e As ProgressBarPaintEventArgs)
+    Public MustOverride Overloads Sub OnPaint(ByVal e As ProgressBarPaintEventArgs)
 
     ''' <summary>
     ''' Style and MarqueeAnimationSpeed are shadowed and only stored; the native bar never receives

@@ -18,7 +18,7 @@ Public MustInherit Class MintRadioButton
     Private _Helper As ButtonBaseHelper
 
     'public
-    Public MustOverride Sub OnPaint(ByVal e As CheckBoxPaintEventArgs)
+    Public MustOverride Overloads Sub OnPaint(ByVal e As CheckBoxPaintEventArgs)
 
     ''' <summary>
     ''' This and the following appearance properties are shadowed and only stored here; the base

@@ -14,7 +14,14 @@ Public MustInherit Class MintRichTextBox
     Private _Padding As Padding
 
     'public
-    Public MustOverride Sub OnPaint(ByVal e As TextBoxPaintEventArgs)
+    Public MustOverride Overloads Sub OnPaint(ByVal e As TextBoxPaintEventArgs)
+
+    ''' <summary>
+    ''' The padding starts at 2, the band the hook paints.
+    ''' </summary>
+    Public Sub New()
+        _Padding = New Padding(2)
+    End Sub
 
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Bindable(False), EditorBrowsable(EditorBrowsableState.Never)>
     Public Shadows Property BorderStyle() As BorderStyle

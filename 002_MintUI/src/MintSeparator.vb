@@ -10,7 +10,7 @@ Public MustInherit Class MintSeparator
     Inherits Control
 
     'public
-    Public MustOverride Sub OnPaint(ByVal e As SeparatorPaintEventArgs)
+    Public MustOverride Overloads Sub OnPaint(ByVal e As SeparatorPaintEventArgs)
 
     Public Sub New()
         SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.Opaque Or ControlStyles.UserPaint, True)
@@ -30,7 +30,8 @@ Public MustInherit Class MintSeparator
     Private Function GetTextFormatFlags() As TextFormatFlags
 
         Dim textFormatFlags As TextFormatFlags = TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter
-        If ShowKeyboardCues Then
+        If Not ShowKeyboardCues Then
+            ' Mnemonic underlines appear only while keyboard cues are shown.
             textFormatFlags = textFormatFlags Or TextFormatFlags.HidePrefix
         End If
 

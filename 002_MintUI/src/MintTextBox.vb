@@ -50,6 +50,13 @@ Public MustInherit Class MintTextBox
         End Get
     End Property
 
+    ''' <summary>
+    ''' The padding starts at 2, the band the hook paints.
+    ''' </summary>
+    Public Sub New()
+        _Padding = New Padding(2)
+    End Sub
+
     ' Methods
     Public MustOverride Overloads Sub OnPaint(ByVal e As TextBoxPaintEventArgs)
 

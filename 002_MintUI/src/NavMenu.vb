@@ -16,6 +16,15 @@ Public MustInherit Class NavMenu : Inherits Control
     Private _HoverItem As NavMenuBaseItem
     Private _SelectedItem As NavMenuBaseItem
 
+    ''' <summary>
+    ''' The paddings start at the defaults that the ShouldSerialize methods below leave out.
+    ''' </summary>
+    Sub New()
+        _Items = New NavMenuItemCollection(Me)
+        _ItemPadding = New Padding(7)
+        _SubItemPadding = New Padding(14, 7, 7, 7)
+    End Sub
+
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Content)> _
     <System.ComponentModel.Category("Behavior")> _
     Public ReadOnly Property Items() As NavMenuItemCollection
@@ -141,6 +150,9 @@ Public MustInherit Class NavMenu : Inherits Control
             _SelectedItem.Selected = False
             If TypeOf _SelectedItem Is NavMenuSubItem Then CType(_SelectedItem, NavMenuSubItem).Parent.SubItemSelected = False
         End If
+        ' Recorded first, so that a call coming back through the item's Selected or the
+        ' TabControl's Selected event returns at once instead of raising ItemSelected again.
+        _SelectedItem = item
         If item IsNot Nothing Then
             item.Selected = True
             Dim eventArgs As NavMenuItemSelectedEventArgs
@@ -150,7 +162,7 @@ Public MustInherit Class NavMenu : Inherits Control
             Else
                 eventArgs = New NavMenuItemSelectedEventArgs(CType(item, NavMenuItem), Nothing)
             End If
-            ' Raised before SelectedTab changes and before _SelectedItem is assigned.
+            ' Raised before SelectedTab changes.
             RaiseEvent ItemSelected(Me, eventArgs)
         End If
         If updateTabControl AndAlso _TabControl IsNot Nothing Then
@@ -160,7 +172,6 @@ Public MustInherit Class NavMenu : Inherits Control
                 _TabControl.SelectedTab = item.TabPage
             End If
         End If
-        _SelectedItem = item
     End Sub
 
     Private Function ShouldSerializeItemPadding() As Boolean

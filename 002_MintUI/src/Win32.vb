@@ -15,6 +15,8 @@ Friend NotInheritable Class Win32
     Public Const WM_NCMOUSELEAVE As Integer = &H2A2
     Public Const WM_MOUSELEAVE As Integer = &H2A3
 
+    Public Const HTCLIENT As Integer = 1
+
     ''' <summary>
     ''' Field order follows NCCALCSIZE_PARAMS (three RECTs, then a pointer), because the structure
     ''' is marshalled by position.
