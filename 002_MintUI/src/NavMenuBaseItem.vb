@@ -4,15 +4,10 @@
 ''' </summary>
 Public MustInherit Class NavMenuBaseItem
 
-    Private _Menu As NavMenu
-    Friend Property Menu() As NavMenu
-        Get
-            Return _Menu
-        End Get
-        Set(ByVal value As NavMenu)
-            _Menu = value
-        End Set
-    End Property
+    ''' <summary>
+    ''' The menu that holds the entry, or Nothing while it is in none.
+    ''' </summary>
+    Friend MustOverride ReadOnly Property Menu() As NavMenu
 
     Private _Text As String
     Public Property Text() As String
@@ -21,7 +16,7 @@ Public MustInherit Class NavMenuBaseItem
         End Get
         Set(ByVal value As String)
             _Text = value
-            If _Menu IsNot Nothing Then _Menu.PerformLayout()
+            If Menu IsNot Nothing Then Menu.PerformLayout()
         End Set
     End Property
 
@@ -30,8 +25,8 @@ Public MustInherit Class NavMenuBaseItem
     ''' </summary>
     Public ReadOnly Property Font() As Font
         Get
-            If _Menu Is Nothing Then Return Control.DefaultFont
-            Return _Menu.Font
+            If Menu Is Nothing Then Return Control.DefaultFont
+            Return Menu.Font
         End Get
     End Property
 
@@ -42,7 +37,7 @@ Public MustInherit Class NavMenuBaseItem
         End Get
         Set(ByVal value As Boolean)
             _Enabled = value
-            If _Menu IsNot Nothing Then _Menu.Invalidate()
+            If Menu IsNot Nothing Then Menu.Invalidate()
         End Set
     End Property
 
@@ -108,9 +103,9 @@ Public MustInherit Class NavMenuBaseItem
         Set(ByVal value As Boolean)
             If _Selected = value Then Return
             _Selected = value
-            If _Menu Is Nothing Then Return
-            If value Then _Menu.SelectItem(Me, True)
-            _Menu.Invalidate()
+            If Menu Is Nothing Then Return
+            If value Then Menu.SelectItem(Me, True)
+            Menu.Invalidate()
         End Set
     End Property
 

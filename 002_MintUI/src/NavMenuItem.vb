@@ -9,6 +9,17 @@ Public Class NavMenuItem
         _SubItems = New NavMenuSubItemCollection(Me)
     End Sub
 
+    Private _Menu As NavMenu
+    Friend Overrides ReadOnly Property Menu() As NavMenu
+        Get
+            Return _Menu
+        End Get
+    End Property
+
+    Friend Sub SetMenu(ByVal menu As NavMenu)
+        _Menu = menu
+    End Sub
+
     Private _SubItems As NavMenuSubItemCollection
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Content)> _
     Public ReadOnly Property SubItems() As NavMenuSubItemCollection

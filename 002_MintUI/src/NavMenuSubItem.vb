@@ -4,6 +4,16 @@
 Public Class NavMenuSubItem
     Inherits NavMenuBaseItem
 
+    ''' <summary>
+    ''' A sub-item is in its parent's menu.
+    ''' </summary>
+    Friend Overrides ReadOnly Property Menu() As NavMenu
+        Get
+            If _Parent Is Nothing Then Return Nothing
+            Return _Parent.Menu
+        End Get
+    End Property
+
     Private _Parent As NavMenuItem
     Public Property Parent() As NavMenuItem
         Get
