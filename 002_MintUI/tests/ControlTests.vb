@@ -1,3 +1,6 @@
+Imports System.ComponentModel.Design
+Imports System.Windows.Forms.Design
+
 ''' <summary>
 ''' Each control's layout as its OnPaint hook receives it, driven as WinForms drives the control.
 ''' </summary>
@@ -236,6 +239,28 @@ Public Class ControlTests
 
         Assert.AreEqual(New Rectangle(0, 0, 200, 100), box.Args.Bounds)
         Assert.AreEqual(New Rectangle(2, 2, 196, 96), box.Args.ClipBounds)
+    End Sub
+
+    <Test>
+    Public Sub DesignersOfferNoVerticalGripsWhereTheControlSetsItsHeight()
+        Using surface As New DesignSurface()
+            surface.BeginLoad(GetType(Form))
+            Dim host = CType(surface.GetService(GetType(IDesignerHost)), IDesignerHost)
+            Dim rules = Function(control As ComponentModel.IComponent) CType(host.GetDesigner(control), ControlDesigner).SelectionRules
+            Dim fixedHeight = SelectionRules.LeftSizeable Or SelectionRules.RightSizeable Or SelectionRules.Moveable Or SelectionRules.Visible
+            Dim allSizeable = SelectionRules.AllSizeable Or SelectionRules.Moveable Or SelectionRules.Visible
+
+            Assert.AreEqual(fixedHeight, rules(host.CreateComponent(GetType(TestSeparator))))
+            Assert.AreEqual(fixedHeight, rules(host.CreateComponent(GetType(TestToggleSwitch))))
+            Dim box = CType(host.CreateComponent(GetType(TestTextBox)), TestTextBox)
+            Assert.AreEqual(fixedHeight, rules(box))
+            box.Multiline = True
+            Assert.AreEqual(allSizeable, rules(box))
+            Dim rich = CType(host.CreateComponent(GetType(TestRichTextBox)), TestRichTextBox)
+            Assert.AreEqual(allSizeable, rules(rich))
+            rich.Multiline = False
+            Assert.AreEqual(fixedHeight, rules(rich))
+        End Using
     End Sub
 
 End Class

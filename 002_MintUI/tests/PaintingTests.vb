@@ -24,6 +24,7 @@ Public Class PaintingTests
                  GlyphRenderer.DrawWindowGlyph(g, New Rectangle(0, 0, 16, 16), WindowGlyph.Close, Color.Black)
                  GlyphRenderer.DrawCheckGlyph(g, New Rectangle(0, 0, 16, 16), Color.Black)
              End Sub)
+        Assert.AreEqual("Mint Glyph", FontHelper.GetFontFamily("Mint Glyph").Name)
     End Sub
 
     <Test>
