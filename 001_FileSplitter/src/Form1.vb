@@ -60,7 +60,13 @@ Public Class Form1
 
         Dim WordCount As Integer
 
-        WordCount = CType(TextBoxWordsPerFile.Text, Integer)
+        Try
+            WordCount = CType(TextBoxWordsPerFile.Text, Integer)
+        Catch ex As OverflowException
+            MessageBox.Show(ex.Message)
+            ButtonSplit.Enabled = True
+            Return
+        End Try
         CurrentFileNumber = 1
         Dim FileSave As String
         FileSave = nothing
@@ -91,8 +97,9 @@ Public Class Form1
     ''' Writes whatever WorkingArray holds now, so callers clear it only after this returns.
     ''' </summary>
     Private Sub WriteFile(ByVal FileName As String)
-        Dim FileWriter As New StreamWriter(FileName)
+        Dim FileWriter As StreamWriter = Nothing
         Try
+            FileWriter = New StreamWriter(FileName)
             Dim Word As String
             For Each Word In WorkingArray
                 FileWriter.Write(Word)
@@ -101,7 +108,7 @@ Public Class Form1
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
-        FileWriter.Close()
+        If FileWriter IsNot Nothing Then FileWriter.Close()
     End Sub
 
 End Class

@@ -27,6 +27,9 @@ Public Class Form1Tests
         For Each file In Directory.GetFiles(_Folder, "SplitFile *.txt")
             System.IO.File.Delete(file)
         Next
+        For Each folder In Directory.GetDirectories(_Folder, "SplitFile *.txt")
+            Directory.Delete(folder)
+        Next
     End Sub
 
     Private Function WordList(name As String, count As Integer) As String
@@ -81,6 +84,28 @@ Public Class Form1Tests
         _Form.ButtonSplit.PerformClick()
 
         Assert.IsEmpty(Directory.GetFiles(_Folder, "SplitFile *.txt"))
+    End Sub
+
+    <Test>
+    Public Sub SplitGoesOnPastAFileThatCannotBeWritten()
+        Directory.CreateDirectory(SplitFile(1))
+        Drop(WordList("ten.txt", 10))
+        _Form.TextBoxWordsPerFile.Text = "4"
+        Dim messages As Integer
+        ' Closes the error message that the failed file shows.
+        Dim closer As New Timer With {.Interval = 100, .Enabled = True}
+        AddHandler closer.Tick, Sub()
+                                    For Each message In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot _Form).ToList()
+                                        message.Close()
+                                        messages += 1
+                                    Next
+                                End Sub
+        _Form.ButtonSplit.PerformClick()
+        closer.Dispose()
+
+        Assert.AreEqual(1, messages)
+        Assert.IsTrue(_Form.ButtonSplit.Enabled)
+        Assert.AreEqual({"word9", "word10"}, System.IO.File.ReadAllLines(SplitFile(3)))
     End Sub
 
 End Class
