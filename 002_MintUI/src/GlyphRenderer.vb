@@ -83,6 +83,7 @@ Public NotInheritable Class GlyphRenderer
         ' PreserveGraphicsTranslateTransform keeps any translation already set on graphics.
         ' NoPadding keeps the drawn size close to the measured one.
         TextRenderer.DrawText(graphics, chr, scaledFont, bounds, foreColor, TextFormatFlags.NoPadding Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.PreserveGraphicsTranslateTransform)
+        scaledFont.Dispose()
     End Sub
 
 End Class

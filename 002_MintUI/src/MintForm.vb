@@ -312,6 +312,7 @@ Public MustInherit Class MintForm
         bufferedGraphics.Render()
         bufferedGraphics.Dispose()
         windowGraphics.Dispose()
+        Win32.ReleaseDC(Handle, hdc)
     End Sub
 
     Private Sub DrawFrame()
@@ -333,6 +334,7 @@ Public MustInherit Class MintForm
         Dim e As New FormPaintFrameEventArgs(g, bounds, clientBounds, _Helper.FrameSize)
         OnPaintFrame(e)
         g.Dispose()
+        Win32.ReleaseDC(Handle, hdc)
     End Sub
 
     Private Sub DrawNonClientArea()

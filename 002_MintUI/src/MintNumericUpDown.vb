@@ -136,6 +136,7 @@ Public MustInherit Class MintNumericUpDown
         'on paint
         OnPaint(e)
         g.Dispose()
+        Win32.ReleaseDC(Handle, hdc)
     End Sub
 
 

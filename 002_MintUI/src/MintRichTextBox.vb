@@ -118,6 +118,7 @@ Public MustInherit Class MintRichTextBox
         'onpaint
         OnPaint(e)
         g.Dispose()
+        Win32.ReleaseDC(Handle, hdc)
     End Sub
 
     Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)

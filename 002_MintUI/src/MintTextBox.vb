@@ -74,6 +74,7 @@ Public MustInherit Class MintTextBox
         Dim paintEvent As New TextBoxPaintEventArgs(g, rectNC, rectEditBouns)
         OnPaint(paintEvent)
         g.Dispose()
+        Win32.ReleaseDC(Handle, windowDC)
     End Sub
 
     Private Function GetEditBounds() As Rectangle

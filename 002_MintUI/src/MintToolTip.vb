@@ -55,6 +55,7 @@ Public MustInherit Class MintToolTip
         Dim paintEvent As New ToolTipPaintEventArgs(e.Graphics, e.Bounds, iconBounds, textBounds, titleBounds, textFlags,
                                                     formatFlags, e.Font, titleFont, e.ToolTipText)
         OnPaint(paintEvent)
+        titleFont.Dispose()
     End Sub
 
     Private Function GetIconBounds() As Rectangle

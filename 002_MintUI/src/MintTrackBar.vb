@@ -26,6 +26,13 @@ Public MustInherit Class MintTrackBar
 
     Public MustOverride Overloads Sub OnPaint(ByVal e As TrackBarPaintEventArgs)
 
+    ' Dispose(False) also runs from the finalizer, so the buffer is freed either way.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        MyBase.Dispose(disposing)
+        Marshal.FreeHGlobal(_RectangleBuffer)
+        _RectangleBuffer = IntPtr.Zero
+    End Sub
+
     Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
         MyBase.OnHandleCreated(e)
         Win32.SetWindowTheme(MyBase.Handle, Nothing, String.Empty)
@@ -70,7 +77,7 @@ Public MustInherit Class MintTrackBar
                 rect.X = thumbBounds.Right
                 rect.Width = channelBounds.Right - thumbBounds.Right
             Else
-                rect.Width = thumbBounds.X
+                rect.Width = thumbBounds.X - channelBounds.X
             End If
         Else
             rect.Y = thumbBounds.Bottom

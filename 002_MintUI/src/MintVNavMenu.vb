@@ -140,8 +140,9 @@ Public MustInherit Class MintVNavMenu
             ' Without an image the text starts at the left padding.
             Dim textoffset As Integer = Math.Max(imageoffset, bounds.X)
             ' Example: a width of 200 with left and right padding of 10 gives bounds.Width
-            ' 180. A 16 pixel image puts textoffset at 31, so the text is at most 149 wide.
-            Dim textwidth As Integer = Math.Min(textsize.Width, bounds.Width - textoffset)
+            ' 180. A 16 pixel image puts textoffset at 31, so the text is at most 149 wide, less
+            ' arrowoffset on a drop-down.
+            Dim textwidth As Integer = Math.Min(textsize.Width, bounds.Width - textoffset - arrowoffset)
 
             Dim textbounds As New Rectangle(textoffset, bounds.Y + bounds.Height \ 2 - textsize.Height \ 2, textwidth, textsize.Height)
 

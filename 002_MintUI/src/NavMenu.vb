@@ -55,7 +55,7 @@ Public MustInherit Class NavMenu : Inherits Control
         End Set
     End Property
     Private Sub ImageList_RecreateHandle(ByVal sender As Object, ByVal e As EventArgs)
-        Update()
+        Invalidate()
     End Sub
     Private Sub ImageList_Disposed(ByVal sender As Object, ByVal e As EventArgs)
         ' Clearing through the property detaches both handlers and re-runs layout, so a disposed

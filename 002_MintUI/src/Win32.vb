@@ -56,6 +56,9 @@ Friend NotInheritable Class Win32
     <DllImport("user32.dll")> Public Shared Function GetWindowDC(handle As IntPtr) As IntPtr
     End Function
 
+    <DllImport("user32.dll")> Public Shared Function ReleaseDC(handle As IntPtr, hdc As IntPtr) As Integer
+    End Function
+
     <DllImport("uxtheme.dll", CharSet:=CharSet.Unicode)> Public Shared Function SetWindowTheme(handle As IntPtr, subAppName As String, subIdLast As String) As Integer
     End Function
 

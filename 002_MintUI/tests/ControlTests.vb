@@ -214,7 +214,9 @@ Public Class ControlTests
     Public Sub NumericUpDownPaintsThePaddingBand()
         Dim spin = Add(New TestNumericUpDown(), New Size(100, 24))
         _Form.Show()
+        Dim objects As Integer = GdiObjects()
         Raise(spin, "OnGotFocus", EventArgs.Empty)
+        Assert.AreEqual(objects, GdiObjects(), "window DC released")
 
         Assert.AreEqual(New Padding(2), spin.Padding)
         Assert.AreEqual(New Rectangle(0, 0, 100, spin.Height), spin.Args.Bounds)
@@ -225,7 +227,9 @@ Public Class ControlTests
     Public Sub TextBoxPaintsThePaddingBand()
         Dim box = Add(New TestTextBox(), New Size(100, 30))
         _Form.Show()
+        Dim objects As Integer = GdiObjects()
         Raise(box, "OnGotFocus", EventArgs.Empty)
+        Assert.AreEqual(objects, GdiObjects(), "window DC released")
 
         Assert.AreEqual(New Rectangle(0, 0, 100, box.Height), box.Args.Bounds)
         Assert.AreEqual(New Rectangle(2, 2, 96, box.Height - 4), box.Args.ClipBounds)
@@ -235,7 +239,9 @@ Public Class ControlTests
     Public Sub RichTextBoxPaintsThePaddingBand()
         Dim box = Add(New TestRichTextBox(), New Size(200, 100))
         _Form.Show()
+        Dim objects As Integer = GdiObjects()
         Raise(box, "OnLostFocus", EventArgs.Empty)
+        Assert.AreEqual(objects, GdiObjects(), "window DC released")
 
         Assert.AreEqual(New Rectangle(0, 0, 200, 100), box.Args.Bounds)
         Assert.AreEqual(New Rectangle(2, 2, 196, 96), box.Args.ClipBounds)

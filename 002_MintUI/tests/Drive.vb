@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' Raises a control's protected handlers the way WinForms does on the matching message.
@@ -35,6 +36,16 @@ Friend Module Drive
             Threading.Thread.Sleep(10)
         End While
     End Sub
+
+    <DllImport("user32.dll")> Private Function GetGuiResources(ByVal process As IntPtr, ByVal flags As Integer) As Integer
+    End Function
+
+    ''' <summary>
+    ''' The GDI objects the process holds (GR_GDIOBJECTS), window DCs among them.
+    ''' </summary>
+    Function GdiObjects() As Integer
+        Return GetGuiResources(Process.GetCurrentProcess().Handle, 0)
+    End Function
 
     Function Center(ByVal bounds As Rectangle) As Point
         Return New Point(bounds.X + bounds.Width \ 2, bounds.Y + bounds.Height \ 2)

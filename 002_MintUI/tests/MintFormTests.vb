@@ -67,6 +67,9 @@ Public Class MintFormTests
     Public Sub CaptionIsLaidOutBetweenFrameAndClient()
         Dim frame As Integer = (_Form.Width - _Form.ClientSize.Width) \ 2
         Dim caption As FormPaintCaptionEventArgs = _Form.Caption
+        Dim objects As Integer = GdiObjects()
+        _Form.Send(WM_NCPAINT)
+        Assert.AreEqual(objects, GdiObjects(), "window DCs released")
 
         Assert.AreEqual(frame, _Form.Frame.FrameSize)
         Assert.AreEqual(New Rectangle(frame, frame, _Form.ClientSize.Width, _Form.Height - _Form.ClientSize.Height - 2 * frame), caption.Bounds)

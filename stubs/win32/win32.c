@@ -11,9 +11,10 @@
 
 typedef void GpGraphics;
 
-/* From libgdiplus: a GDI+ graphics drawing on an X drawable. */
+/* From libgdiplus: a GDI+ graphics drawing on an X drawable, and its release. */
 int GdipCreateFromXDrawable_linux(Drawable drawable, Display *display,
                                   GpGraphics **graphics);
+int GdipDeleteGraphics(GpGraphics *graphics);
 
 typedef struct {
     int32_t size;
@@ -24,6 +25,7 @@ typedef struct {
 
 static Display *display;
 static TRACKMOUSEEVENT last_mouse_event;
+static uint32_t window_dcs; /* handed out by GetWindowDC and not yet released */
 
 /* uxtheme: X11 has no visual styles to switch off. */
 int32_t SetWindowTheme(void *window, const uint16_t *app_name,
@@ -39,8 +41,7 @@ int32_t SetWindowTheme(void *window, const uint16_t *app_name,
  * user32: Mono's Control.Handle is the client X window; its parent is the
  * control's whole window, non-client band included. The returned "DC" is a
  * libgdiplus GpGraphics on that parent, which is what libgdiplus'
- * GdipCreateFromHDC (behind Graphics.FromHdc) expects. It is never freed:
- * MintUI declares no ReleaseDC.
+ * GdipCreateFromHDC (behind Graphics.FromHdc) expects. ReleaseDC frees it.
  */
 void *GetWindowDC(void *handle)
 {
@@ -60,7 +61,25 @@ void *GetWindowDC(void *handle)
         XFree(children);
     if (GdipCreateFromXDrawable_linux(parent, display, &graphics) != 0)
         return NULL;
+    window_dcs++;
     return graphics;
+}
+
+/* user32: frees a DC from GetWindowDC; 1 when it was released. */
+int32_t ReleaseDC(void *handle, GpGraphics *dc)
+{
+    (void)handle;
+    if (!dc || GdipDeleteGraphics(dc) != 0)
+        return 0;
+    window_dcs--;
+    return 1;
+}
+
+/* user32: the GDI objects in use (flags 0, GR_GDIOBJECTS) are the DCs not released. */
+uint32_t GetGuiResources(void *process, uint32_t flags)
+{
+    (void)process;
+    return flags == 0 ? window_dcs : 0;
 }
 
 /* user32: keeps the request; X11 reports pointer leave itself. */
