@@ -37,5 +37,11 @@ namespace Coffee.Wpf.Tests {
             Assert.That(command.CanExecute("yes"), Is.True);
             Assert.That(command.CanExecute("no"), Is.False);
         }
+
+        [Test]
+        public void NullCanExecuteOnlyWhereTheValueTypeIsNullable() {
+            Assert.That(new RelayCommand<int>(p => { }, p => true).CanExecute(null), Is.False);
+            Assert.That(new RelayCommand<int?>(p => { }, p => p == null).CanExecute(null), Is.True);
+        }
     }
 }

@@ -38,8 +38,12 @@ namespace Coffee.Wpf.Binding {
             var handlerType = targetEventInfo.EventHandlerType;
             // Looked up by name, so renaming EventHandlerProxy breaks every binding. Binding it to
             // a narrower handler type such as RoutedEventHandler relies on parameter
-            // contravariance.
-            var eventHandlerProxyMethod = GetType().GetMethod("EventHandlerProxy", BindingFlags.NonPublic | BindingFlags.Instance);
+            // contravariance, which a struct argument such as DependencyPropertyChangedEventArgs
+            // lacks: that handler binds to StructEventHandlerProxy made for the struct.
+            var eventArgsType = handlerType.GetMethod("Invoke").GetParameters()[1].ParameterType;
+            var eventHandlerProxyMethod = eventArgsType.IsValueType
+                ? GetType().GetMethod("StructEventHandlerProxy", BindingFlags.NonPublic | BindingFlags.Instance).MakeGenericMethod(eventArgsType)
+                : GetType().GetMethod("EventHandlerProxy", BindingFlags.NonPublic | BindingFlags.Instance);
             return Delegate.CreateDelegate(handlerType, this, eventHandlerProxyMethod);
         }
 
@@ -56,12 +60,16 @@ namespace Coffee.Wpf.Binding {
             return Delegate.CreateDelegate(handlerType, this, eventHandlerProxyMethod);
         }
 
+        private void StructEventHandlerProxy<TEventArgs>(object sender, TEventArgs eventArgs) where TEventArgs : struct {
+            EventHandlerProxy(sender, eventArgs);
+        }
+
         /// <summary>
         /// The target method is found by name on every raise. The event is silently ignored when
         /// the sender is not a FrameworkElement or has no DataContext. An overloaded ActionName
         /// makes GetMethod throw.
         /// </summary>
-        private void EventHandlerProxy(object sender, EventArgs eventArgs) {
+        private void EventHandlerProxy(object sender, object eventArgs) {
             var frameworkElement = sender as FrameworkElement;
             var model = frameworkElement?.DataContext;
             if (model == null) return;

@@ -17,9 +17,10 @@ namespace Coffee.Wpf.Command {
 
         /// <summary>
         /// The predicate is re-run whenever CommandManager raises RequerySuggested. Call
-        /// CommandManager.InvalidateRequerySuggested to force a refresh.
+        /// CommandManager.InvalidateRequerySuggested to force a refresh. A null parameter with a
+        /// value-type T, as WPF passes before the binding has a value, can't execute.
         /// </summary>
-        public bool CanExecute(object parameter) { return _canExecute == null || _canExecute((T) parameter); }
+        public bool CanExecute(object parameter) { return _canExecute == null || (parameter != null || default(T) == null) && _canExecute((T) parameter); }
 
         /// <summary>
         /// A null parameter with a value-type T throws when unboxed.
