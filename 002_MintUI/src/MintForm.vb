@@ -91,33 +91,27 @@ Public MustInherit Class MintForm
         End If
 
         Select Case m.Msg
-            Case 133, 174, 175
-                ' WM_NCPAINT, WM_NCUAHDRAWCAPTION, WM_NCUAHDRAWFRAME
+            Case Win32.WM_NCPAINT, Win32.WM_NCUAHDRAWCAPTION, Win32.WM_NCUAHDRAWFRAME
                 DrawNonClientArea()
                 Return
-            Case 6
-                ' WM_ACTIVATE
+            Case Win32.WM_ACTIVATE
                 MyBase.WndProc(m)
                 DrawNonClientArea()
                 Return
-            Case 674, 675
-                ' WM_NCMOUSELEAVE, WM_MOUSELEAVE
+            Case Win32.WM_NCMOUSELEAVE, Win32.WM_MOUSELEAVE
                 _TrackingMouse = False
                 ClearMouseState()
                 DrawNonClientArea()
-            Case 160
-                ' WM_NCMOUSEMOVE
+            Case Win32.WM_NCMOUSEMOVE
                 TrackMouse()
-            Case 161
-                ' WM_NCLBUTTONDOWN
+            Case Win32.WM_NCLBUTTONDOWN
                 If Not ControlBox Then
                     Exit Select
                 End If
 
                 Dim point = PtrToNonClientPoint(m.LParam)
                 UpdateMouseDown(ControlButtonsContainPoint(point))
-            Case 162
-                ' WM_NCLBUTTONUP
+            Case Win32.WM_NCLBUTTONUP
                 If Not ControlBox Then
                     Exit Select
                 End If
@@ -147,8 +141,7 @@ Public MustInherit Class MintForm
                     End If
                 End If
 
-            Case 163
-                ' WM_NCLBUTTONDBLCLK
+            Case Win32.WM_NCLBUTTONDBLCLK
                 If Not ControlBox OrElse Not ShowIcon Then
                     Exit Select
                 End If
@@ -161,8 +154,7 @@ Public MustInherit Class MintForm
                     Close()
                 End If
 
-            Case 132
-                ' WM_NCHITTEST
+            Case Win32.WM_NCHITTEST
                 If ControlBox Then
                     Dim point = PtrToNonClientPoint(m.LParam)
                     Dim isOverButton As Boolean = True

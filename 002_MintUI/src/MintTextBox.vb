@@ -122,18 +122,18 @@ Public MustInherit Class MintTextBox
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As Message)
-        If (m.Msg = 132) Then
+        If (m.Msg = Win32.WM_NCHITTEST) Then
             Dim coord As Int32 = m.LParam.ToInt32()
             ' Shifting left then right by 16 sign-extends the low word into x; the high word gives
             ' y. Example: a low word of &HFFFF gives x = -1.
             Dim location As New Point(coord << 16 >> 16, coord >> 16)
 
             If Me.ClientRectangle.Contains(Me.PointToClient(PointToNonClient(location))) Then
-                m.Result = New IntPtr(1)
+                m.Result = New IntPtr(Win32.HTCLIENT)
                 Return
             End If
         Else
-            If (m.Msg = 131) Then
+            If (m.Msg = Win32.WM_NCCALCSIZE) Then
                 ' A zero WParam means LParam holds a single RECT; otherwise NewWindow in the
                 ' larger structure is adjusted. Either way the rectangle is edited before the base
                 ' handler runs.
@@ -146,7 +146,7 @@ Public MustInherit Class MintTextBox
                     ncSize.NewWindow = LayoutNativeRectangle(ncSize.NewWindow)
                     Marshal.StructureToPtr(ncSize, m.LParam, False)
                 End If
-            ElseIf (m.Msg = 133) Then
+            ElseIf (m.Msg = Win32.WM_NCPAINT) Then
                 ' The base handler is skipped so that only the derived painting appears in the
                 ' border.
                 DrawNonClientArea()
