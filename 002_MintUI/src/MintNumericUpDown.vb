@@ -107,7 +107,7 @@ Public MustInherit Class MintNumericUpDown
                     rect = LayoutNativeRectangle(rect)
                     Marshal.StructureToPtr(rect, m.LParam, False)
                 Else
-                    Dim csp As Win32.WM_NCSIZE = Marshal.PtrToStructure(m.LParam, GetType(Win32.WM_NCSIZE))
+                    Dim csp As Win32.NCCALCSIZE_PARAMS = Marshal.PtrToStructure(m.LParam, GetType(Win32.NCCALCSIZE_PARAMS))
                     csp.NewWindow = LayoutNativeRectangle(csp.NewWindow)
                     Marshal.StructureToPtr(csp, m.LParam, False)
                 End If

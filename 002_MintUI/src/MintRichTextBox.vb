@@ -92,7 +92,7 @@ Public MustInherit Class MintRichTextBox
                     rect = LayoutNativeRectangle(rect)
                     Marshal.StructureToPtr(rect, m.LParam, False)
                 Else
-                    Dim csp As Win32.WM_NCSIZE = CType(Marshal.PtrToStructure(m.LParam, GetType(Win32.WM_NCSIZE)), Win32.WM_NCSIZE)
+                    Dim csp As Win32.NCCALCSIZE_PARAMS = CType(Marshal.PtrToStructure(m.LParam, GetType(Win32.NCCALCSIZE_PARAMS)), Win32.NCCALCSIZE_PARAMS)
                     csp.NewWindow = LayoutNativeRectangle(csp.NewWindow)
                     Marshal.StructureToPtr(csp, m.LParam, False)
                 End If

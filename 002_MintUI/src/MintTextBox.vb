@@ -142,7 +142,7 @@ Public MustInherit Class MintTextBox
                     nativeRect = LayoutNativeRectangle(nativeRect)
                     Marshal.StructureToPtr(nativeRect, m.LParam, False)
                 Else
-                    Dim ncSize As Win32.WM_NCSIZE = CType(Marshal.PtrToStructure(m.LParam, GetType(Win32.WM_NCSIZE)), Win32.WM_NCSIZE)
+                    Dim ncSize As Win32.NCCALCSIZE_PARAMS = CType(Marshal.PtrToStructure(m.LParam, GetType(Win32.NCCALCSIZE_PARAMS)), Win32.NCCALCSIZE_PARAMS)
                     ncSize.NewWindow = LayoutNativeRectangle(ncSize.NewWindow)
                     Marshal.StructureToPtr(ncSize, m.LParam, False)
                 End If

@@ -18,10 +18,10 @@ Friend NotInheritable Class Win32
     Public Const HTCLIENT As Integer = 1
 
     ''' <summary>
-    ''' Field order follows NCCALCSIZE_PARAMS (three RECTs, then a pointer), because the structure
-    ''' is marshalled by position.
+    ''' Field order follows the Windows structure (three RECTs, then a pointer), because it is
+    ''' marshalled by position.
     ''' </summary>
-    Public Structure WM_NCSIZE
+    Public Structure NCCALCSIZE_PARAMS
         Public NewWindow As RECT
         Public OldWindow As RECT
         Public OldClient As RECT
