@@ -87,7 +87,7 @@ Public MustInherit Class MintNumericUpDown
         If m.Msg = Win32.WM_NCHITTEST Then
             ' LParam carries the screen point as two signed 16-bit halves; shifting left then
             ' right by 16 sign-extends the low half. For &H00C8FFF6, X is -10 and Y is 200.
-            Dim point As Int32 = CInt(m.LParam.ToInt32), X As Int32 = point << 16 >> 16, Y As Int32 = point >> 16
+            Dim point As Int32 = m.LParam.ToInt32, X As Int32 = point << 16 >> 16, Y As Int32 = point >> 16
             ' The point is shifted by the padding before the test, and this ClientRectangle spans
             ' the whole window, so presses on the padding report HTCLIENT and arrive as client
             ' mouse messages.

@@ -65,7 +65,7 @@ Public MustInherit Class MintProgressBar
         End If
         ' The fraction is clamped to 0..1. Minimum 0, Maximum 200, Value 50 and Width 120 give a
         ' 30-pixel fill.
-        Dim percent As Double = Math.Max(Math.Min(CDbl(Value - Minimum) / CDbl(range), 1.0R), 0.0R)
+        Dim percent As Double = Math.Max(Math.Min((Value - Minimum) / range, 1.0R), 0.0R)
 
         Return New Rectangle(0, 0, CInt(Width * percent), Height)
     End Function

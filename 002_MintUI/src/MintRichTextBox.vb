@@ -74,7 +74,7 @@ Public MustInherit Class MintRichTextBox
     Protected Overrides Sub WndProc(ByRef m As Message)
         If m.Msg = Win32.WM_NCHITTEST Then
             ' LParam holds signed 16-bit screen coordinates; the shift pair sign-extends X.
-            Dim point As Int32 = CInt(m.LParam.ToInt32), X As Int32 = point << 16 >> 16, Y As Int32 = point >> 16
+            Dim point As Int32 = m.LParam.ToInt32, X As Int32 = point << 16 >> 16, Y As Int32 = point >> 16
             ' The point is shifted by the padding and this ClientRectangle spans the whole window,
             ' so presses on the padding report HTCLIENT.
             If ClientRectangle.Contains(PointToClient(PointToNonClient(New Point(X, Y)))) Then
