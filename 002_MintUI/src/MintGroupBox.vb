@@ -53,11 +53,11 @@ Public MustInherit Class MintGroupBox
         Dim textBounds As Rectangle = GetTextBounds(e.Graphics, formatFlags)
         Dim headerBounds As Rectangle = GetHeaderBounds()
 
-        Dim e2 = New GroupBoxPaintEventArgs(e.Graphics, _
-                                            formatFlags, _
-                                            textBounds, _
-                                            headerBounds)
-        OnPaint(e2)
+        Dim paintEvent = New GroupBoxPaintEventArgs(e.Graphics, _
+                                                    formatFlags, _
+                                                    textBounds, _
+                                                    headerBounds)
+        OnPaint(paintEvent)
     End Sub
 
     Private Function GetTextFormatFlags() As TextFormatFlags
@@ -79,9 +79,9 @@ Public MustInherit Class MintGroupBox
         ' Text is measured at most Width - 14 wide. At Width 200 with 60-pixel text, the X
         ' position is 6, or 134 for right-to-left.
         Dim textBounds As New Rectangle(0, 0, Width - 14, Height)
-        Dim markSize As Size = TextRenderer.MeasureText(graphics, Text, Font, textBounds.Size, formatFlags)
-        textBounds.Width = markSize.Width
-        textBounds.Height = markSize.Height
+        Dim textSize As Size = TextRenderer.MeasureText(graphics, Text, Font, textBounds.Size, formatFlags)
+        textBounds.Width = textSize.Width
+        textBounds.Height = textSize.Height
 
         If (formatFlags And TextFormatFlags.Right) = TextFormatFlags.Right Then
             textBounds.X = Width - textBounds.Width - 7 + 1
@@ -94,8 +94,7 @@ Public MustInherit Class MintGroupBox
 
     Private Function GetHeaderBounds() As Rectangle
         ' The header is the full width and one font height tall, regardless of the text size.
-        Dim headerBounds As New Rectangle(0, 0, Me.Width, Me.FontHeight)
-        Return headerBounds
+        Return New Rectangle(0, 0, Me.Width, Me.FontHeight)
     End Function
 
     Public MustOverride Overloads Sub OnPaint(e As GroupBoxPaintEventArgs)

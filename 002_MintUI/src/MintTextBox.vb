@@ -68,10 +68,10 @@ Public MustInherit Class MintTextBox
         Dim windowDC As IntPtr = Win32.GetWindowDC(Handle)
         Dim g As Graphics = Graphics.FromHdc(windowDC)
         Dim rectNC As New Rectangle(0, 0, Width, Height)
-        Dim rectEditBouns As Rectangle = GetEditBounds()
+        Dim editBounds As Rectangle = GetEditBounds()
 
-        g.ExcludeClip(rectEditBouns)
-        Dim paintEvent As New TextBoxPaintEventArgs(g, rectNC, rectEditBouns)
+        g.ExcludeClip(editBounds)
+        Dim paintEvent As New TextBoxPaintEventArgs(g, rectNC, editBounds)
         OnPaint(paintEvent)
         g.Dispose()
         Win32.ReleaseDC(Handle, windowDC)
@@ -79,17 +79,14 @@ Public MustInherit Class MintTextBox
 
     Private Function GetEditBounds() As Rectangle
         ' Example: a 100x30 box with padding 2 gives (2, 2, 96, 26).
-        Dim rectEdit As New Rectangle(_Padding.Left, _Padding.Top, Me.Width - _Padding.Left - _Padding.Right, Me.Height - _Padding.Top - _Padding.Bottom)
-        Return rectEdit
+        Return New Rectangle(_Padding.Left, _Padding.Top, Me.Width - _Padding.Left - _Padding.Right, Me.Height - _Padding.Top - _Padding.Bottom)
     End Function
 
     ''' <summary>
     ''' A padding of 2 on every side counts as the default and is not written by the designer.
     ''' </summary>
     Private Function ShouldSerializePadding() As Boolean
-        Dim current As Padding = Me.Padding
-        Dim paddingEmpty As New Padding(2)
-        Return If(current.Equals(paddingEmpty), False, True)
+        Return Not Me.Padding.Equals(New Padding(2))
     End Function
 
     Private Function PointToNonClient(ByVal location As Point) As Point

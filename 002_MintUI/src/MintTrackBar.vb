@@ -50,8 +50,7 @@ Public MustInherit Class MintTrackBar
 
     Private Function GetThumbBounds() As Rectangle
         Dim tb As Win32.RECT = GetElementBounds(&H419)
-        Dim progressBounds As New Rectangle(tb.Left, tb.Top, tb.Right - tb.Left, tb.Bottom - tb.Top)
-        Return progressBounds
+        Return New Rectangle(tb.Left, tb.Top, tb.Right - tb.Left, tb.Bottom - tb.Top)
     End Function
 
     Private Function GetChannelBounds() As Rectangle
@@ -89,12 +88,12 @@ Public MustInherit Class MintTrackBar
     Private Function GetTickPositions() As Int32()
         ' A range of 2 or less yields no ticks. Example: Minimum 0, Maximum 10, TickFrequency 2
         ' gives a range of 8 and queries i = 1, 3, 5, 7.
-        Dim TickRange As Int32 = System.Math.Max(MyBase.Maximum - MyBase.Minimum - 2, 0)
-        If TickRange = 0 Then Return New Int32() {}
+        Dim tickRange As Int32 = System.Math.Max(MyBase.Maximum - MyBase.Minimum - 2, 0)
+        If tickRange = 0 Then Return New Int32() {}
         Dim ticks As New List(Of Int32)
-        Dim i As Int32, j As Int32 = MyBase.TickFrequency
+        Dim i As Int32, frequency As Int32 = MyBase.TickFrequency
         Dim m As Message
-        For i = j - 1 To TickRange Step j
+        For i = frequency - 1 To tickRange Step frequency
             m = Message.Create(MyBase.Handle, &H40F, New IntPtr(i), IntPtr.Zero)
             ' Sent straight to the base WndProc so that this class's message handling is bypassed.
             ' Each result is stored as returned.
