@@ -70,8 +70,8 @@ Public MustInherit Class MintLabel
             imageBounds = _Helper.CalcImageRenderBounds(Image, clientBounds, _Helper.RtlTranslateContent(ImageAlign))
         End If
 
-        Dim e2 As New LabelPaintEventArgs(e.Graphics, imageBounds, clientBounds, flags)
-        OnPaint(e2)
+        Dim paintEvent As New LabelPaintEventArgs(e.Graphics, imageBounds, clientBounds, flags)
+        OnPaint(paintEvent)
     End Sub
 
     Private Function GetClientBounds() As Rectangle

@@ -51,9 +51,9 @@ Public MustInherit Class MintProgressBar
     Protected NotOverridable Overrides Sub OnPaint(ByVal e As PaintEventArgs)
 
         Dim bound As Rectangle = GetProgressBounds()
-        Dim progressBoundsEventArgs As New ProgressBarPaintEventArgs(e.Graphics, bound)
+        Dim paintEvent As New ProgressBarPaintEventArgs(e.Graphics, bound)
         'on paint
-        OnPaint(progressBoundsEventArgs)
+        OnPaint(paintEvent)
     End Sub
 
 

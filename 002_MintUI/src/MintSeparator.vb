@@ -22,9 +22,9 @@ Public MustInherit Class MintSeparator
 
         Dim textFormatFlags As TextFormatFlags = GetTextFormatFlags()
         Dim textBound As Rectangle = GetTextBounds(e.Graphics, textFormatFlags)
-        Dim labelPaintEventArgs As New SeparatorPaintEventArgs(e.Graphics, textFormatFlags, textBound)
+        Dim paintEvent As New SeparatorPaintEventArgs(e.Graphics, textFormatFlags, textBound)
         'on paint
-        OnPaint(labelPaintEventArgs)
+        OnPaint(paintEvent)
     End Sub
 
     Private Function GetTextFormatFlags() As TextFormatFlags

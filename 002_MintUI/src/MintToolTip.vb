@@ -48,12 +48,12 @@ Public MustInherit Class MintToolTip
         Dim titleFont As New Font(e.Font, FontStyle.Bold)
         Dim textFlags As TextFormatFlags = GetTextFormatFlags(e.AssociatedControl.RightToLeft)
         ' The title is measured on one line; the body text can wrap.
-        Dim formatFlags As TextFormatFlags = (textFlags Or TextFormatFlags.SingleLine)
+        Dim titleFlags As TextFormatFlags = textFlags Or TextFormatFlags.SingleLine
         Dim iconBounds As Rectangle = GetIconBounds()
-        Dim titleBounds As Rectangle = GetTitleBounds(iconBounds, e.Bounds, titleFont, formatFlags)
+        Dim titleBounds As Rectangle = GetTitleBounds(iconBounds, e.Bounds, titleFont, titleFlags)
         Dim textBounds As Rectangle = GetTextBounds(iconBounds, titleBounds, e.Bounds, e.Font, textFlags, e.ToolTipText)
         Dim paintEvent As New ToolTipPaintEventArgs(e.Graphics, e.Bounds, iconBounds, textBounds, titleBounds, textFlags,
-                                                    formatFlags, e.Font, titleFont, e.ToolTipText)
+                                                    titleFlags, e.Font, titleFont, e.ToolTipText)
         OnPaint(paintEvent)
         titleFont.Dispose()
     End Sub
@@ -80,9 +80,9 @@ Public MustInherit Class MintToolTip
                                    ByVal textFont As Font, ByVal formatFlags As TextFormatFlags, ByVal text As String) As Rectangle
         ' Text goes below the title and never above y 1. With no title but an icon it starts at y
         ' 2. Example: a title at y 2 with height 15 puts the text at y 17.
-        Dim num As Int32 = System.Math.Max(titleBounds.Bottom, 1)
-        If ((titleBounds = Rectangle.Empty) AndAlso Not (iconBounds = Rectangle.Empty)) Then num = 2
-        Dim textBounds As New Rectangle(iconBounds.Right + 2, num, 0, 0)
+        Dim textTop As Int32 = System.Math.Max(titleBounds.Bottom, 1)
+        If ((titleBounds = Rectangle.Empty) AndAlso Not (iconBounds = Rectangle.Empty)) Then textTop = 2
+        Dim textBounds As New Rectangle(iconBounds.Right + 2, textTop, 0, 0)
         textBounds.Width = System.Math.Max(clientBounds.Width - titleBounds.X, 0)
         textBounds.Height = System.Math.Max(clientBounds.Height - titleBounds.Y, 0)
         textBounds.Size = TextRenderer.MeasureText(text, textFont, clientBounds.Size, formatFlags)

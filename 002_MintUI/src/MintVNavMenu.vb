@@ -113,10 +113,10 @@ Public MustInherit Class MintVNavMenu
             Dim maxheight As Integer = Math.Max(Math.Max(textsize.Height, imagesize.Height), arrowsize.Height)
             ' The item's Bounds is the full-width row from x = 0, so a hover or click in the
             ' padding still hits the item.
-            Dim childbounds As New Rectangle(0, offsety, Width, maxheight + ItemPadding.Top + ItemPadding.Bottom)
-            Dim bounds As New Rectangle(ItemPadding.Left, childbounds.Y + ItemPadding.Top, _
-                                          childbounds.Width - ItemPadding.Left - ItemPadding.Right, _
-                                          childbounds.Height - ItemPadding.Top - ItemPadding.Bottom)
+            Dim rowbounds As New Rectangle(0, offsety, Width, maxheight + ItemPadding.Top + ItemPadding.Bottom)
+            Dim bounds As New Rectangle(ItemPadding.Left, rowbounds.Y + ItemPadding.Top, _
+                                          rowbounds.Width - ItemPadding.Left - ItemPadding.Right, _
+                                          rowbounds.Height - ItemPadding.Top - ItemPadding.Bottom)
 
             Dim arrowbounds As Rectangle = Rectangle.Empty
             Dim arrowoffset As Integer = 0
@@ -146,7 +146,7 @@ Public MustInherit Class MintVNavMenu
 
             Dim textbounds As New Rectangle(textoffset, bounds.Y + bounds.Height \ 2 - textsize.Height \ 2, textwidth, textsize.Height)
 
-            i.Bounds = childbounds
+            i.Bounds = rowbounds
             i.TextBounds = textbounds
             i.ArrowBounds = arrowbounds
             i.ImageBounds = imagebounds
@@ -154,12 +154,12 @@ Public MustInherit Class MintVNavMenu
             ' start is taken before offsety moves, so ChildBounds spans the header row plus
             ' any expanded sub-items.
             Dim start As Integer = offsety
-            offsety += childbounds.Height
+            offsety += rowbounds.Height
 
             ' offsety is passed ByRef; LayoutSubItems moves it past every sub-item, so the
             ' next item starts below them.
             If i.Expanded Then LayoutSubItems(i, offsety)
-            i.ChildBounds = New Rectangle(0, childbounds.Y, Width, offsety - start)
+            i.ChildBounds = New Rectangle(0, rowbounds.Y, Width, offsety - start)
         Next
     End Sub
 

@@ -18,9 +18,9 @@ Public NotInheritable Class ProgressBarPaintEventArgs : Inherits EventArgs
         End Get
     End Property
 
-    Public Sub New(ByVal graphics As Graphics, ByVal ProgressBounds As Rectangle)
+    Public Sub New(ByVal graphics As Graphics, ByVal progressBounds As Rectangle)
         _Graphics = graphics
-        _ProgressBounds = ProgressBounds
+        _ProgressBounds = progressBounds
     End Sub
 
 End Class
